@@ -385,7 +385,7 @@ nextj:
                             GoTo nextj1
                         End If
 
-                        sb.Append(DataGridView1.Rows.Item(i).Cells(j).Value)
+                        sb.Append(System.Net.WebUtility.HtmlEncode(DataGridView1.Rows.Item(i).Cells(j).Value))
 nextj1:
                         sb.Append("</td>")
 

@@ -213,6 +213,7 @@ Public Class FormTests
 
     <Fact>
     Public Sub J3_PreviewShowsTheGridAsTheItemWiseSalesReport()
+        Exec("update icitems set itemdesc = ? where itemcode = ?", "Red <gadget> & co", "ITM2")
         Drive(Sub(f)
                   Run(f, AddressOf f.cmdShowReport.PerformClick)
                   Dim d = Dialog(f, AddressOf f.cmdPrvw.PerformClick)
@@ -221,7 +222,7 @@ Public Class FormTests
                   ' Mono's WebBrowser keeps no text without an engine, so read what Preview handed it.
                   Dim html = Read(f, Function() CStr(GetType(OESaleItmw).GetMethod("ConvertToHtmlFile", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, Nothing)))
                   For Each part In {"<h1>Test Co<", "<h3>Item wise Sales<", "For the Period : 01-Dec-2026 - 05-Dec-2026<", ">S.No.<", ">ItemCode<", ">ItemDescription<",
-                                    ">Sales_Qty<", ">S-Returns<", ">Net-Sales<", ">Last SaleRate<", ">01<", ">02<", ">Blue widget<", ">14.00<", ">03.00<", ">11.00<", ">07.00<", ">Red gadget<", ">09.00<", ">04.00<"}
+                                    ">Sales_Qty<", ">S-Returns<", ">Net-Sales<", ">Last SaleRate<", ">01<", ">02<", ">Blue widget<", ">14.00<", ">03.00<", ">11.00<", ">07.00<", ">Red &lt;gadget&gt; &amp; co<", ">09.00<", ">04.00<"}
                       Assert.Contains(part, html)
                   Next
                   Assert.Equal(3, html.Split({"<tr "}, StringSplitOptions.None).Length - 1)
