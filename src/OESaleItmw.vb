@@ -45,13 +45,13 @@ Public Class OESaleItmw
     ''' working-area height of 1040 and a form height of 547 give Top = CInt(520 - 273.5) = 246,
     ''' because CInt rounds halves to even.
     ''' </summary>
-    Private Sub GLChrtCtrl_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
+    Private Sub OESaleItmw_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
         Dim workingRectangle As Rectangle = Screen.FromControl(Me).WorkingArea
         Me.Top = workingRectangle.Top + CInt((workingRectangle.Height / 2) - (Me.Height / 2))
         Me.Left = workingRectangle.Left + CInt((workingRectangle.Width / 2) - (Me.Width / 2))
     End Sub
 
-    Private Sub GLTranlist_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub OESaleItmw_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' Only the first Load runs this block. The sales-unit list below sits outside the guard,
         ' so it is rebuilt and its checks cleared each time Load runs.
         If ActiInit <= 0 Then
@@ -113,7 +113,7 @@ Public Class OESaleItmw
         projdesc.SelectedIndex = -1
         projdesc.Text = ""
     End Sub
-    Private Sub h_itemcdfm_Click(sender As Object, e As EventArgs) Handles h_itemcode.Click
+    Private Sub h_itemcode_Click(sender As Object, e As EventArgs) Handles h_itemcode.Click
         itemcode.Text = HelpShow("itemcode", Me.Name, itemcode.Text, "itemcode", "")
         itemcode.Focus()
     End Sub
@@ -124,13 +124,13 @@ Public Class OESaleItmw
     ''' <summary>
     ''' F2 opens the same lookup as the "&gt;" button.
     ''' </summary>
-    Private Sub itemcdfm_KeyDown(sender As Object, e As KeyEventArgs) Handles itemcode.KeyDown
+    Private Sub itemcode_KeyDown(sender As Object, e As KeyEventArgs) Handles itemcode.KeyDown
         If e.KeyCode = Keys.F2 Then
             itemcode.Text = HelpShow("itemcode", Me.Name, itemcode.Text, "itemcode", "")
             itemcode.Focus()
         End If
     End Sub
-    Private Sub acctcdto_KeyDown(sender As Object, e As KeyEventArgs) Handles acctcode.KeyDown
+    Private Sub acctcode_KeyDown(sender As Object, e As KeyEventArgs) Handles acctcode.KeyDown
         If e.KeyCode = Keys.F2 Then
             acctcode.Text = HelpShow("acctcode", Me.Name, acctcode.Text, "acctcode", "")
             acctcode.Focus()
@@ -407,7 +407,7 @@ nextj1:
 
     End Function
 
-    Private Sub GLTranlist_Disposed(sender As Object, e As EventArgs) Handles MyBase.Disposed
+    Private Sub OESaleItmw_Disposed(sender As Object, e As EventArgs) Handles MyBase.Disposed
         Me.Cursor = Cursors.Default
     End Sub
 
