@@ -23,7 +23,7 @@ Public Class OESaleItmw
         Dim keyPressed As Keys = CType(msg.WParam.ToInt32, System.Windows.Forms.Keys)
         Select Case keyPressed
             Case Keys.Enter
-                Dim nam As String = Me.ActiveControl.GetType.Name.Trim.ToString.ToUpper
+                Dim nam As String = Me.ActiveControl.GetType.Name.Trim.ToUpper
                 If nam = "TextBox".ToUpper Then
                     SendKeys.Send("{tab}")
                     Return True
@@ -82,10 +82,10 @@ Public Class OESaleItmw
             datefm.Format = DateTimePickerFormat.Custom
             datefm.CustomFormat = sDTDefaultFMT
             ' The Format/CDate round-trip requires that CDate can parse sDTDefaultFMT output back.
-            datefm.Value = CDate(Format(mdatefm, sDTDefaultFMT).ToString)
+            datefm.Value = CDate(Format(mdatefm, sDTDefaultFMT))
             dateto.Format = DateTimePickerFormat.Custom
             dateto.CustomFormat = sDTDefaultFMT
-            dateto.Value = CDate(Format(mdateto, sDTDefaultFMT).ToString)
+            dateto.Value = CDate(Format(mdateto, sDTDefaultFMT))
 
             bindprojects()
 
@@ -137,8 +137,8 @@ Public Class OESaleItmw
         End If
     End Sub
     Private Sub cmdShowReport_Click(sender As Object, e As EventArgs) Handles cmdShowReport.Click
-        mdatefm = CDate(Format(datefm.Value, sDTDefaultFMT).ToString)
-        mdateto = CDate(Format(dateto.Value, sDTDefaultFMT).ToString)
+        mdatefm = CDate(Format(datefm.Value, sDTDefaultFMT))
+        mdateto = CDate(Format(dateto.Value, sDTDefaultFMT))
         Dim scntr As String = ""
         Dim item As Object
         For Each item In sunitlist.CheckedItems
@@ -273,8 +273,7 @@ Public Class OESaleItmw
 
         If destout = 1 Or destout = 2 Then
             Me.Cursor = Cursors.Default
-            Dim tmphtmlstr As String = ""
-            tmphtmlstr = ConvertToHtmlFile()
+            Dim tmphtmlstr As String = ConvertToHtmlFile()
             Me.Cursor = Cursors.Default
             Dim nfrm As New ShowHTMLRpt
             With nfrm
@@ -289,7 +288,6 @@ Public Class OESaleItmw
     ''' Columns are chosen by substring match of their upper-cased name against colnames.
     ''' </summary>
     Private Function ConvertToHtmlFile() As String
-        Dim tmphtmlrpt_str As String = ""
         'HTML FILE BEGIN
         Dim sb As System.Text.StringBuilder = New System.Text.StringBuilder
         Const SPACE As String = "&nbsp"
@@ -313,10 +311,8 @@ Public Class OESaleItmw
         Dim i, j, nrows As Integer
         Dim colnames, ncolnames As String
 
-        colnames = ""
         colnames = "ROWID,ITEMCODE,ITEMDESC,SLSQTY,SRTQTY,NETSLS,LASTSLSRATE"
 
-        ncolnames = ""
         ncolnames = "ROWID,SLSQTY,SRTQTY,NETSLS,LASTSLSRATE"
 
         sb.Append("<p class='ex1'>")
@@ -352,7 +348,7 @@ Public Class OESaleItmw
 
                         ' Null cells, such as a missing last rate or description, become a
                         ' non-breaking space so the bordered cell still renders.
-                        If IsDBNull((DataGridView1.Rows.Item(i).Cells(j).Value)) Then
+                        If IsDBNull(DataGridView1.Rows.Item(i).Cells(j).Value) Then
                             sb.Append(SPACE)
                             GoTo nextj
                         End If
@@ -376,7 +372,7 @@ nextj:
 
                         sb.Append("<td align='left' valign='top' style='border: solid 1px blue;'>")
 
-                        If IsDBNull((DataGridView1.Rows.Item(i).Cells(j).Value)) Then
+                        If IsDBNull(DataGridView1.Rows.Item(i).Cells(j).Value) Then
                             sb.Append(SPACE)
                             GoTo nextj1
                         End If
@@ -402,8 +398,7 @@ nextj1:
         sb.Append("</body>")
         sb.Append("</html>")
 
-        tmphtmlrpt_str = sb.ToString
-        Return tmphtmlrpt_str
+        Return sb.ToString
 
     End Function
 
