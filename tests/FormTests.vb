@@ -151,7 +151,7 @@ Public Class FormTests
     End Function
 
     <Fact>
-    Public Sub J1_OpenShowsTitleSavedDatesUnitsAndProjects()
+    Public Sub OpenShowsTitleSavedDatesUnitsAndProjects()
         Drive(Sub(f) Run(f, Sub()
                                 Assert.Equal("Item wise Sales @ Test Co (TESTER) Rel. 1.0.0.0", f.Text)
                                 Assert.Equal(#12/1/2026#, f.datefm.Value.Date)
@@ -164,7 +164,7 @@ Public Class FormTests
     End Sub
 
     <Fact>
-    Public Sub J2_ShowSumsSalesAndReturnsPerItemAndSavesTheDates()
+    Public Sub ShowSumsSalesAndReturnsPerItemAndSavesTheDates()
         Drive(Sub(f)
                   Run(f, Sub()
                              f.dateto.Value = #12/6/2026#
@@ -178,7 +178,7 @@ Public Class FormTests
     End Sub
 
     <Fact>
-    Public Sub J2_EachFilterNarrowsTheReport()
+    Public Sub EachFilterNarrowsTheReport()
         Drive(Sub(f)
                   Dim show = Function(setFilter As Action)
                                  Run(f, Sub()
@@ -200,7 +200,7 @@ Public Class FormTests
     End Sub
 
     <Fact>
-    Public Sub J2_J3_EmptyRangeSaysNoRecordAndPreviewRefuses()
+    Public Sub EmptyRangeSaysNoRecordAndPreviewRefuses()
         Drive(Sub(f)
                   Run(f, Sub()
                              f.datefm.Value = #10/1/2026#
@@ -212,7 +212,7 @@ Public Class FormTests
     End Sub
 
     <Fact>
-    Public Sub J3_PreviewShowsTheGridAsTheItemWiseSalesReport()
+    Public Sub PreviewShowsTheGridAsTheItemWiseSalesReport()
         Exec("update icitems set itemdesc = ? where itemcode = ?", "Red <gadget> & co", "ITM2")
         Drive(Sub(f)
                   Run(f, AddressOf f.cmdShowReport.PerformClick)
@@ -230,7 +230,7 @@ Public Class FormTests
     End Sub
 
     <Fact>
-    Public Sub J4_ItemLookUpFillsTheChosenCode()
+    Public Sub ItemLookUpFillsTheChosenCode()
         Drive(Sub(f)
                   Dim d = Dialog(f, AddressOf f.h_itemcode.PerformClick)
                   Run(f, Sub() d.Controls.OfType(Of TextBox)().First().Text = "gad")
@@ -241,7 +241,7 @@ Public Class FormTests
     End Sub
 
     <Fact>
-    Public Sub J5_PartyLookUpOnF2FillsTheChosenCodeAndEscKeepsTheField()
+    Public Sub PartyLookUpOnF2FillsTheChosenCodeAndEscKeepsTheField()
         Drive(Sub(f)
                   Dim d = Dialog(f, Sub() Raise(f.acctcode, Keys.F2))
                   Run(f, Sub() d.Controls.OfType(Of TextBox)().First().Text = "Beta")
@@ -254,7 +254,7 @@ Public Class FormTests
     End Sub
 
     <Fact>
-    Public Sub J6_SelectAllAndNoneCheckEveryUnit()
+    Public Sub SelectAllAndNoneCheckEveryUnit()
         Drive(Sub(f) Run(f, Sub()
                                 f.sunitall.PerformClick()
                                 Assert.Equal(2, f.sunitlist.CheckedItems.Count)
@@ -264,7 +264,7 @@ Public Class FormTests
     End Sub
 
     <Fact>
-    Public Sub J7_CloseClosesTheForm()
+    Public Sub CloseClosesTheForm()
         Dim closed As Boolean = False
         Drive(Sub(f)
                   AddHandler f.FormClosed, Sub() closed = True
@@ -274,7 +274,7 @@ Public Class FormTests
     End Sub
 
     <Fact>
-    Public Sub J8_EnterMovesToTheNextField()
+    Public Sub EnterMovesToTheNextField()
         Drive(Sub(f)
                   Run(f, Sub() f.itemcode.Focus())
                   WaitActive(f)
@@ -284,7 +284,7 @@ Public Class FormTests
     End Sub
 
     <Fact>
-    Public Sub J9_ResizingRecentresTheForm()
+    Public Sub ResizingRecentresTheForm()
         Drive(Sub(f) Run(f, Sub()
                                 f.Size = New Size(700, 400)
                                 Dim area = Screen.FromControl(f).WorkingArea
