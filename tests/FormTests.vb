@@ -56,10 +56,15 @@ Public Class FormTests
         End Using
     End Sub
 
+    ' Work started on the form's thread and not waited for; the form closes only after it has
+    ' returned, since Mono's message loop never ends if the form closes inside a dialog's loop.
+    Private Shared ReadOnly started As New List(Of IAsyncResult)
+
     ' Opens the form as the host does and runs its message loop here, while script plays the
     ' user from another thread; every window closes when the script ends.
     Private Shared Sub Drive(script As Action(Of OESaleItmw))
         Dim f As New OESaleItmw
+        started.Clear()
         Dim failure As Exception = Nothing
         Dim shown As New ManualResetEvent(False)
         AddHandler f.Shown, Sub() shown.Set()
@@ -75,7 +80,7 @@ Public Class FormTests
                                        Try
                                            f.BeginInvoke(New Action(Sub()
                                                                         For Each d In Application.OpenForms.Cast(Of Form)().Reverse().ToArray()
-                                                                            d.Close()
+                                                                            If d IsNot f OrElse started.All(Function(w) w.IsCompleted) Then d.Close()
                                                                         Next
                                                                     End Sub))
                                        Catch ex As InvalidOperationException ' closed meanwhile
@@ -100,7 +105,7 @@ Public Class FormTests
 
     ' Starts work that opens a modal dialog and returns that dialog.
     Private Shared Function Dialog(f As Form, work As Action) As Form
-        f.BeginInvoke(work)
+        started.Add(f.BeginInvoke(work))
         For i = 1 To 100
             Thread.Sleep(100)
             Dim d = Read(f, Function() Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.Modal AndAlso x.Visible))
@@ -119,7 +124,7 @@ Public Class FormTests
 
     ' Starts work on w's thread without waiting for it, then gives it time to run.
     Private Shared Sub Later(w As Form, work As Action)
-        w.BeginInvoke(work)
+        started.Add(w.BeginInvoke(work))
         Thread.Sleep(500)
     End Sub
 
